@@ -89,6 +89,23 @@ Partial Public Class SalesCsvImportForm
 
     End Sub
 
+    ''' <summary>
+    ''' Deletes the OK files (folder of entry 202, name of entry 202 & "_yyyyMMdd.csv") dated more
+    ''' than entry 202's Flag days before today. A Flag of 0 keeps them all.
+    ''' </summary>
+    Private Sub SubOK_FIle_Delete()
+        Dim strLimit As String = Format(Now.AddDays(-gudt項目Data(202).intFlag), "yyyyMMdd")
+        Dim strDate As String
+
+        If gudt項目Data(202).intFlag = 0 OrElse Not Directory.Exists(gudt項目Data(202).strDummy) Then Exit Sub
+        For Each strFile As String In Directory.GetFiles(gudt項目Data(202).strDummy, gudt項目Data(202).strName & "_*.csv")
+            strDate = Path.GetFileNameWithoutExtension(strFile).Substring(gudt項目Data(202).strName.Length + 1)
+            If strDate Like "########" AndAlso strDate < strLimit Then
+                File.Delete(strFile)
+            End If
+        Next
+    End Sub
+
     Private Function subPDFFile_Out() As Integer
 
         ' 初期処理

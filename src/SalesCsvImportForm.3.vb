@@ -127,6 +127,11 @@ Partial Public Class SalesCsvImportForm
         If gblnAutoRun = True Then
             gobjCommDB.psbログ出力("自動実行開始しました。")
 
+            gintTenpoH = txtTENPO.Text
+            gintRegnoH = txtREGNO.Text
+            gintSdateH = Replace(txtSDATE.Text, "/", "")
+            gintMeisaiH = txtMeisai.Text
+
             If FncCSV読込処理() = True Then
                 If Fnc実行処理() = False Then
                     gobjCommDB.psbログ出力ERR_LOG(gstrPGMID, "実行処理失敗しました。", Nothing)

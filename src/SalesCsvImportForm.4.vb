@@ -294,6 +294,8 @@ FncCSV_Write_Item_Exit:
                 End If
                 FncCSV読込処理 = False
             End If
+        Else
+            FncCSV読込処理 = False
         End If
 
         '件名の設定

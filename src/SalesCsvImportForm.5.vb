@@ -359,7 +359,8 @@ Partial Public Class SalesCsvImportForm
 
         With gudtURTZ(intLine)
 
-            ' Only the EOS code, quantity and the two sales amounts are stored on the row.
+            ' Only the EOS code, quantity and the two sales amounts are stored on the row; 90 to 92
+            ' carry a bad field's error type and message.
             Select Case intXml
 
                 Case 18 'EOSCD
@@ -388,6 +389,11 @@ Partial Public Class SalesCsvImportForm
                     ' mdecKEI3 always mirrors the tax-included sales amount.
                     .mdecKEI3 = .mdecURKEIS
 
+                Case 90, 92 'エラー区分
+                    .mintERR = CInt(strData)
+
+                Case 91 'エラー内容
+                    .mstrErr = .mstrErr & "," & strData
 
             End Select
 

@@ -4,14 +4,6 @@ Option Explicit On
 Partial Public Class SalesCsvImportForm
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents CboTENPO As System.Windows.Forms.ComboBox
-
-    Private mstrCommand As String
-    ''' <summary>
-    ''' This must be set before subXml_to_項目Data runs.
-    ''' </summary>
-    Public mXml画面定義 As XmlData
-
 #Region "初期処理"
 
     ''' <summary>

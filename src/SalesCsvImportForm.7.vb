@@ -283,11 +283,11 @@ Partial Public Class SalesCsvImportForm
     '****************************************************************************************************
     Private Function FncSETMF_CO_GET(ByVal lngJAN As Long) As Integer
         Dim QCol As EnumerableRowCollection(Of DataRow)
-        ' This returns the highest GYO for the JAN, not the number of rows. GYO 1, 2, 3 gives 3,
-        ' and GYO 1, 3 also gives 3. No rows gives 0.
-        QCol = From row In gdtbSETMF Where row.Field(Of Long)("JAN") = lngJAN
+        ' This returns the highest GYO of the set whose code CD is the JAN, not the number of rows.
+        ' GYO 1, 2, 3 gives 3, and GYO 1, 3 also gives 3. No rows gives 0.
+        QCol = From row In gdtbSETMF Where row.Field(Of Long)("CD") = lngJAN
         If QCol.Any() Then
-            Return QCol.Max(Function(row) CInt(row.Field(Of Integer)("GYO")))
+            Return QCol.Max(Function(row) CInt(row.Field(Of Long)("GYO")))
         Else
             Return (0)
         End If

@@ -392,8 +392,7 @@ Fnc実行後処理_End:
                 gobjCommDB.psbログ出力("実行処理を終了しました。")
             Else
                 gobjCommDB.psbログ出力("実行処理を終了しました。")
-                ' In an automatic run, no message is shown and the form closes after logging.
-                Me.Close()
+                ' In an automatic run, no message is shown; FrmH0596OH_Shown closes the form.
             End If
 
         Else
@@ -402,7 +401,6 @@ Fnc実行後処理_End:
                 gobjCommDB.psbログ出力("実行中にエラーが発生しました。")
             Else
                 gobjCommDB.psbログ出力("実行中にエラーが発生しました。")
-                Me.Close()
             End If
         End If
 
