@@ -66,10 +66,10 @@ Public Module Screen
                                                          If failure Is Nothing Then failure = e.Exception
                                                          CloseAll()
                                                      End Sub
-        Dim watchdog As New Windows.Forms.Timer With {.Interval = 60000}
+        Dim watchdog As New Windows.Forms.Timer With {.Interval = 30000}
         AddHandler watchdog.Tick, Sub()
                                       watchdog.Stop()
-                                      If failure Is Nothing Then failure = New TimeoutException("screen still open after 60 s")
+                                      If failure Is Nothing Then failure = New TimeoutException("screen still open after 60 s: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().Name & "/" & f.Text & "/" & f.Visible)))
                                       CloseAll()
                                   End Sub
         AddHandler Application.ThreadException, onError
@@ -90,6 +90,8 @@ Public Module Screen
             watchdog.Dispose()
             RemoveHandler Application.ThreadException, onError
             pending.Clear()
+            If poller IsNot Nothing Then poller.Dispose()
+            poller = Nothing
         End Try
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
@@ -110,21 +112,23 @@ Public Module Screen
         t.Start()
     End Sub
 
-    Private ReadOnly pending As New List(Of Windows.Forms.Timer)
+    Private ReadOnly pending As New Queue(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
+    Private poller As Windows.Forms.Timer
 
-    ''' <summary>When a shown form matches, runs the answer on it once (from inside its modal loop).</summary>
+    ''' <summary>Queues an answer: when a shown form matches the first queued answer, it runs on it once.</summary>
     Public Sub OnForm(match As Func(Of Form, Boolean), answer As Action(Of Form))
-        Dim t As New Windows.Forms.Timer With {.Interval = 50}
-        pending.Add(t)
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso match(x))
-                               If f Is Nothing Then Exit Sub
-                               t.Stop()
-                               t.Dispose()
-                               pending.Remove(t)
-                               answer(f)
-                           End Sub
-        t.Start()
+        pending.Enqueue(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(match, answer))
+        If poller IsNot Nothing Then Exit Sub
+        poller = New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler poller.Tick, Sub()
+                                    If pending.Count = 0 Then Exit Sub
+                                    Dim head = pending.Peek()
+                                    Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso head.Key.Invoke(x))
+                                    If f Is Nothing Then Exit Sub
+                                    pending.Dequeue()
+                                    head.Value.Invoke(f)
+                                End Sub
+        poller.Start()
     End Sub
 
     Public Sub OnDialog(Of T As Form)(answer As Action(Of T))
@@ -136,8 +140,7 @@ Public Module Screen
         OnForm(Function(f) f.GetType().Name = "MessageBoxForm",
                Sub(f)
                    If texts IsNot Nothing Then texts.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
-                   Dim b = Find(Of Button)(f, Function(x) x.DialogResult = result)
-                   b.PerformClick()
+                   f.DialogResult = result
                End Sub)
     End Sub
 
@@ -172,10 +175,20 @@ Public Module Screen
         Return DirectCast(parent.Controls.Find(name, True).Single(), T)
     End Function
 
-    ''' <summary>Presses keys as the keyboard does, on the focused control of the screen.</summary>
-    Public Sub Keys(text As String)
-        SendKeys.SendWait(text)
+    ''' <summary>Presses keys (X key names such as F10, shift+F1, Home) as the keyboard does, through X.</summary>
+    Public Sub Keys(ParamArray names As String())
+        Dim top = Application.OpenForms(Application.OpenForms.Count - 1)
+        top.Activate()
         Application.DoEvents()
+        ' With no window manager the keyboard goes to the window under the pointer.
+        Dim center = top.PointToScreen(New Drawing.Point(top.ClientSize.Width \ 2, top.ClientSize.Height \ 2))
+        Using p = Process.Start(New ProcessStartInfo("xdotool", "mousemove " & center.X & " " & center.Y & " key --delay 30 " & String.Join(" ", names)) With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+        For i = 1 To 50
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
     End Sub
 End Module
 
