@@ -59,7 +59,7 @@ Partial Public Class SalesCsvImportForm
         txtMeisai.Text = Format(gudt項目Data(154).intFlag, "0")
 
         Fkey(1) = True
-        Fkey(3) = False
+        Fkey(3) = True
         Fkey(5) = False
         Fkey(4) = True
         Fkey(6) = False

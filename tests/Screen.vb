@@ -15,8 +15,9 @@ Public Module Screen
     Public ReadOnly DefinitionFile As String = Path.Combine(AppDir, "INI", "H0596OH_売上売掛CSV取込.xml")
     Public ReadOnly ShiftJis As Encoding = Encoding.GetEncoding("Shift_JIS")
     Public Const ConnectionString As String = "Host=localhost;Port=5439;Database=mate;Username=mate;Password=mate"
-    Private ReadOnly ShippedSettings As String = File.ReadAllText(SettingsFile, ShiftJis)
-    Private ReadOnly ShippedDefinition As String = File.ReadAllText(DefinitionFile, ShiftJis)
+    Private ReadOnly SourceIni As String = Path.Combine(AppDir, "..", "..", "..", "..", "src", "INI")
+    Private ReadOnly ShippedSettings As String = File.ReadAllText(Path.Combine(SourceIni, "初期設定.xml"), ShiftJis)
+    Private ReadOnly ShippedDefinition As String = File.ReadAllText(Path.Combine(SourceIni, "H0596OH_売上売掛CSV取込.xml"), ShiftJis)
 
     ''' <summary>Test company 9: settings, definition (start line 2) and folders of its own.</summary>
     Public Sub Prepare(Optional staff As String = "00001", Optional history As String = "0")
@@ -68,7 +69,7 @@ Public Module Screen
                                                      End Sub
         Dim watchdog As New Windows.Forms.Timer With {.Interval = 30000}
         AddHandler watchdog.Tick, Sub()
-                                      watchdog.Stop()
+                                      watchdog.Interval = 3000
                                       If failure Is Nothing Then failure = New TimeoutException("screen still open after 60 s: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().Name & "/" & f.Text & "/" & f.Visible)))
                                       CloseAll()
                                   End Sub
@@ -97,9 +98,13 @@ Public Module Screen
     End Sub
 
     Private Sub CloseAll()
-        For Each f In Application.OpenForms.Cast(Of Form).Reverse().ToList()
-            f.Close()
-        Next
+        ' A modal dialog ends its own loop by its DialogResult; the screen closes once none is left.
+        Dim top = Application.OpenForms.Cast(Of Form).LastOrDefault()
+        If top Is Nothing Then
+            Application.ExitThread()
+            Exit Sub
+        End If
+        If top.Modal Then top.DialogResult = DialogResult.Cancel Else top.Close()
     End Sub
 
     Public Sub Later(action As Action, Optional ms As Integer = 20)
@@ -152,8 +157,8 @@ Public Module Screen
                    If path Is Nothing Then
                        f.Close()
                    Else
-                       FileDialogOf(f).GetType().GetField("fileNameComboBox", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(FileDialogOf(f)).Text = path
-                       DirectCast(FileDialogOf(f).GetType().GetField("openSaveButton", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(FileDialogOf(f)), Button).PerformClick()
+                       GetType(FileDialog).GetField("fileNameComboBox", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(FileDialogOf(f)).Text = path
+                       DirectCast(GetType(FileDialog).GetField("openSaveButton", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(FileDialogOf(f)), Button).PerformClick()
                    End If
                End Sub)
     End Sub
@@ -179,10 +184,24 @@ Public Module Screen
     Public Sub Keys(ParamArray names As String())
         Dim top = Application.OpenForms(Application.OpenForms.Count - 1)
         top.Activate()
+        ' Mono leaves no control focused once a dialog has closed; a user clicks back into the form.
+        If Not top.ContainsFocus Then
+            If top.ActiveControl IsNot Nothing Then top.ActiveControl.Focus() Else top.Focus()
+        End If
         Application.DoEvents()
         ' With no window manager the keyboard goes to the window under the pointer.
         Dim center = top.PointToScreen(New Drawing.Point(top.ClientSize.Width \ 2, top.ClientSize.Height \ 2))
-        Using p = Process.Start(New ProcessStartInfo("xdotool", "mousemove " & center.X & " " & center.Y & " key --delay 30 " & String.Join(" ", names)) With {.UseShellExecute = False})
+        Xdotool("mousemove " & center.X & " " & center.Y & " windowfocus " & top.Handle.ToInt64() & " key --delay 30 " & String.Join(" ", names))
+    End Sub
+
+    ''' <summary>Clicks (count times) at a point of a control with the mouse, through X.</summary>
+    Public Sub Click(target As Control, Optional x As Integer = 10, Optional y As Integer = 10, Optional count As Integer = 1)
+        Dim p = target.PointToScreen(New Drawing.Point(x, y))
+        Xdotool("mousemove " & p.X & " " & p.Y & " click --repeat " & count & " --delay 80 1")
+    End Sub
+
+    Private Sub Xdotool(args As String)
+        Using p = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False})
             p.WaitForExit()
         End Using
         For i = 1 To 50
@@ -190,6 +209,7 @@ Public Module Screen
             Threading.Thread.Sleep(10)
         Next
     End Sub
+
 End Module
 
 ''' <summary>Rows of test company 9, written and read through the Oracle client as the program uses it.</summary>
