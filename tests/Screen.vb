@@ -60,6 +60,8 @@ Public Module Screen
         "A,99001,未登録,100,100,1",
         "A,13001,詰合せ,3300,3000,1"}
 
+    Private abandoned As Boolean
+
     Public Sub Run(script As Action(Of SalesCsvImportForm))
         Dim failure As Exception = Nothing
         Dim frm As SalesCsvImportForm
@@ -86,7 +88,14 @@ Public Module Screen
                                                   If Not frm.IsDisposed Then frm.Close()
                                               End Sub)
             watchdog.Start()
-            Application.Run(frm)
+            ' The harness pumps the screen's messages itself: Mono loses the quit of Application.Run
+            ' when the screen closes inside a nested pump (a key press handled by the script).
+            abandoned = False
+            frm.Show()
+            Do Until frm.IsDisposed OrElse abandoned
+                Application.DoEvents()
+                Threading.Thread.Sleep(5)
+            Loop
         Finally
             watchdog.Dispose()
             RemoveHandler Application.ThreadException, onError
@@ -101,7 +110,7 @@ Public Module Screen
         ' A modal dialog ends its own loop by its DialogResult; the screen closes once none is left.
         Dim top = Application.OpenForms.Cast(Of Form).LastOrDefault()
         If top Is Nothing Then
-            Application.ExitThread()
+            abandoned = True
             Exit Sub
         End If
         If top.Modal Then top.DialogResult = DialogResult.Cancel Else top.Close()
@@ -200,7 +209,7 @@ Public Module Screen
         Xdotool("mousemove " & p.X & " " & p.Y & " click --repeat " & count & " --delay 80 1")
     End Sub
 
-    Private Sub Xdotool(args As String)
+    Public Sub Xdotool(args As String)
         Using p = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False})
             p.WaitForExit()
         End Using
