@@ -1,7 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Text
-Imports System.Xml.Serialization
 
 ''' <summary>
 ''' 画面定義（H0596OH_売上売掛CSV取込.xml）の参照・変更画面。
@@ -21,9 +19,8 @@ Public Class FrmH0596OH_変更
     ''' <summary>保存した時 True（保存せずに閉じた時は False）</summary>
     Public gblnSetFlag As Boolean
 
-    Private Const mstr画面定義_File As String = "\INI\H0596OH_売上売掛CSV取込.xml"
-    Private mstrXml画面定義_File As String
-    Private mShift_JIS As Encoding = Encoding.GetEncoding("Shift_JIS")
+    ' 定義を読んだ画面（定義ファイル名・シリアライザ・Shift_JIS を共に使う）
+    Private ReadOnly mfrm画面 As SalesCsvImportForm = Application.OpenForms.OfType(Of SalesCsvImportForm)().First()
 
     ' 列見出し（通常項目の欄の並び）
     Private ReadOnly mstr列名() As String = {"Dummy", "名称", "Flag", "col", "Check", "Num", "Zero", "Byte", "NULL"}
@@ -38,24 +35,10 @@ Public Class FrmH0596OH_変更
 
         Call subControl_Create()
 
-        '定義ファイル名（SalesCsvImportForm.subXml_画面定義_Read と同じ）
-        With gobjCommDB
-            Select Case .gintSYS_TYPE
-                Case 1 'システムフォルダ
-                    mstrXml画面定義_File = .mstrSYSTEM_DIR & mstr画面定義_File
-                    If File.Exists(mstrXml画面定義_File) = False Then
-                        mstrXml画面定義_File = gstrAPL_PATH & mstr画面定義_File
-                    End If
-                Case Else
-                    mstrXml画面定義_File = gstrAPL_PATH & mstr画面定義_File
-            End Select
-        End With
-
         'XMLファイルの読み取り
-        If File.Exists(mstrXml画面定義_File) = True Then
-            Dim serializer As New XmlSerializer(GetType(SalesCsvImportForm.XmlData))
-            Using objSR As New StreamReader(mstrXml画面定義_File, mShift_JIS)
-                mXml画面定義 = CType(serializer.Deserialize(objSR), SalesCsvImportForm.XmlData)
+        If File.Exists(mfrm画面.mstrXml画面定義_File) = True Then
+            Using objSR As New StreamReader(mfrm画面.mstrXml画面定義_File, mfrm画面.Shift_JIS)
+                mXml画面定義 = CType(mfrm画面.serializer.Deserialize(objSR), SalesCsvImportForm.XmlData)
             End Using
         End If
 
@@ -235,11 +218,10 @@ Public Class FrmH0596OH_変更
         mXml画面定義 = CType(objData, SalesCsvImportForm.XmlData)
 
         'XMLファイル作成（シリアライズ）  ----+++++++++++++++++++++++++++++++++++++++++++++++
-        Dim serializer As New XmlSerializer(GetType(SalesCsvImportForm.XmlData))
         '書込み先ファイルを開く(引数に「False」を指定し上書き)
-        Dim objSW As New StreamWriter(mstrXml画面定義_File, False, mShift_JIS)
+        Dim objSW As New StreamWriter(mfrm画面.mstrXml画面定義_File, False, mfrm画面.Shift_JIS)
         '保存
-        serializer.Serialize(objSW, mXml画面定義)
+        mfrm画面.serializer.Serialize(objSW, mXml画面定義)
         '閉じる
         objSW.Close()
         '----------------------------------------------------------------------

@@ -19,156 +19,21 @@ Namespace NnsTextBox
             ALL_KIGOU = 1
         End Enum
 
-        Private mintCharMode As CHAR_MODE = CHAR_MODE.hankaku
-        Private mintDecimal As Integer = 0
-        Private mstrDefault As String = ""
-        Private mblnErrValue As Boolean = False
-        Private mblnExitCheck As Boolean = False
-        Private mstrFormat As String = ""
-        Private mintMaxByte As Integer = 0
-        Private mdecMaxValue As Decimal = 0D
-        Private mdecMinValue As Decimal = 0D
-        Private mintMode As USE_MODE = USE_MODE.hankaku
-        Private mstrMsg As String = ""
-        Private mblnNextFocus As Boolean = False
-        Private mstrOnlyChar As String = ""
-        Private mblnSelAll As Boolean = False
-        Private mblnマイナス As Boolean = False
-
-        Public Property NnsCharMode As CHAR_MODE
-            Get
-                Return mintCharMode
-            End Get
-            Set(value As CHAR_MODE)
-                mintCharMode = value
-            End Set
-        End Property
-
+        Public Property NnsCharMode As CHAR_MODE = CHAR_MODE.hankaku
         Public Property NnsDecimal As Integer
-            Get
-                Return mintDecimal
-            End Get
-            Set(value As Integer)
-                mintDecimal = value
-            End Set
-        End Property
-
-        Public Property NnsDefault As String
-            Get
-                Return mstrDefault
-            End Get
-            Set(value As String)
-                mstrDefault = value
-            End Set
-        End Property
-
+        Public Property NnsDefault As String = ""
         Public Property NnsErrValue As Boolean
-            Get
-                Return mblnErrValue
-            End Get
-            Set(value As Boolean)
-                mblnErrValue = value
-            End Set
-        End Property
-
         Public Property NnsExitCheck As Boolean
-            Get
-                Return mblnExitCheck
-            End Get
-            Set(value As Boolean)
-                mblnExitCheck = value
-            End Set
-        End Property
-
-        Public Property NnsFormat As String
-            Get
-                Return mstrFormat
-            End Get
-            Set(value As String)
-                mstrFormat = value
-            End Set
-        End Property
-
+        Public Property NnsFormat As String = ""
         Public Property NnsMaxByte As Integer
-            Get
-                Return mintMaxByte
-            End Get
-            Set(value As Integer)
-                mintMaxByte = value
-            End Set
-        End Property
-
         Public Property NnsMaxValue As Decimal
-            Get
-                Return mdecMaxValue
-            End Get
-            Set(value As Decimal)
-                mdecMaxValue = value
-            End Set
-        End Property
-
         Public Property NnsMinValue As Decimal
-            Get
-                Return mdecMinValue
-            End Get
-            Set(value As Decimal)
-                mdecMinValue = value
-            End Set
-        End Property
-
-        Public Property NnsMode As USE_MODE
-            Get
-                Return mintMode
-            End Get
-            Set(value As USE_MODE)
-                mintMode = value
-            End Set
-        End Property
-
-        Public Property NnsMsg As String
-            Get
-                Return mstrMsg
-            End Get
-            Set(value As String)
-                mstrMsg = value
-            End Set
-        End Property
-
+        Public Property NnsMode As USE_MODE = USE_MODE.hankaku
+        Public Property NnsMsg As String = ""
         Public Property NnsNextFocus As Boolean
-            Get
-                Return mblnNextFocus
-            End Get
-            Set(value As Boolean)
-                mblnNextFocus = value
-            End Set
-        End Property
-
-        Public Property NnsOnlyChar As String
-            Get
-                Return mstrOnlyChar
-            End Get
-            Set(value As String)
-                mstrOnlyChar = value
-            End Set
-        End Property
-
+        Public Property NnsOnlyChar As String = ""
         Public Property NnsSelAll As Boolean
-            Get
-                Return mblnSelAll
-            End Get
-            Set(value As Boolean)
-                mblnSelAll = value
-            End Set
-        End Property
-
         Public Property Nnsﾏｲﾅｽ As Boolean
-            Get
-                Return mblnマイナス
-            End Get
-            Set(value As Boolean)
-                mblnマイナス = value
-            End Set
-        End Property
 
         '-------------------------------------------------------------------
         '  機能： フォーカス取得時の全選択
@@ -177,7 +42,7 @@ Namespace NnsTextBox
 
             MyBase.OnEnter(e)
 
-            If mblnSelAll Then
+            If NnsSelAll Then
                 Me.SelectAll()
             End If
 
@@ -192,7 +57,7 @@ Namespace NnsTextBox
 
             If e.Handled Then Exit Sub
 
-            If e.KeyCode = Keys.Enter And mblnNextFocus Then
+            If e.KeyCode = Keys.Enter And NnsNextFocus Then
                 Dim frmParent As Form = Me.FindForm()
 
                 e.Handled = True
@@ -212,7 +77,7 @@ Namespace NnsTextBox
             Dim chrKey As Char = e.KeyChar
 
             If Not Char.IsControl(chrKey) Then
-                Select Case mintMode
+                Select Case NnsMode
                     Case USE_MODE.hankaku
                         If Not (chrKey >= "0"c And chrKey <= "9"c) Then
                             e.Handled = True

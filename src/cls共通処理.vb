@@ -113,7 +113,7 @@ Public Class cls共通処理
 #Region "ログ"
     Public Sub psbログ出力(ByVal strMsg As String)
         Dim strFile As String = Xml初期設定.XmlLOG_PATH & "\" & Xml初期設定.XmlLOG
-        File.AppendAllText(strFile, Format(Now, "yyyy/MM/dd HH:mm:ss") & "," & strMsg & vbCrLf, Encoding.UTF8)
+        File.AppendAllText(strFile, Format(Now, "yyyy/MM/dd HH:mm:ss") & "," & strMsg & vbCrLf, New UTF8Encoding(False))
     End Sub
 
     Public Sub psbログ出力ERR(ByVal strPGM As String, ByVal strSQL As String, Optional ByVal ex As Exception = Nothing)
