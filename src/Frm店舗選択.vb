@@ -52,12 +52,12 @@ Public Class Frm店舗選択
     End Sub
 
     ''' <summary>
-    ''' 全解除：一覧が空で接続が開いていれば店舗を読み込み、見出しを mstr名称 にし、全てのチェックを外す。
+    ''' 全解除：一覧が空なら店舗を読み込み、見出しを mstr名称 にし、全てのチェックを外す。
     ''' </summary>
     Public Sub subProc_Ｇ全解除()
         Dim intI As Integer
 
-        If chkTenpo.Items.Count = 0 AndAlso mcnnMate IsNot Nothing AndAlso mcnnMate.State = ConnectionState.Open Then
+        If chkTenpo.Items.Count = 0 Then
             Call subTenpo_Read()
         End If
 
@@ -88,9 +88,7 @@ Public Class Frm店舗選択
             Loop
 
         Catch ex As Exception
-            If gobjcommDB IsNot Nothing Then
-                gobjcommDB.psbログ出力ERR(gstrPGMID, strSQL, ex)
-            End If
+            gobjcommDB.psbログ出力ERR(gstrPGMID, strSQL, ex)
         Finally
             If drdMate IsNot Nothing Then
                 drdMate.Close()

@@ -33,7 +33,6 @@ Namespace frmMASTER_GET
         Public mlngOutCD As Long '   選択されたコード
 #End Region
 
-        Friend WithEvents lblCond As System.Windows.Forms.Label
         Friend WithEvents lstMaster As System.Windows.Forms.ListView
         Friend WithEvents pnlButton As System.Windows.Forms.Panel
         Friend WithEvents btnOK As System.Windows.Forms.Button
@@ -41,19 +40,12 @@ Namespace frmMASTER_GET
 
         Public Sub New()
 
-            lblCond = New System.Windows.Forms.Label
             lstMaster = New System.Windows.Forms.ListView
             pnlButton = New System.Windows.Forms.Panel
             btnOK = New System.Windows.Forms.Button
             btnCancel = New System.Windows.Forms.Button
 
             Me.SuspendLayout()
-
-            '範囲指定の表示（指定がある時のみ）
-            lblCond.Name = "lblCond"
-            lblCond.Dock = DockStyle.Top
-            lblCond.Height = 40
-            lblCond.Visible = False
 
             '一覧
             lstMaster.Name = "lstMaster"
@@ -98,7 +90,6 @@ Namespace frmMASTER_GET
 
             'Fill は最後に重ねる（Top/Bottom の残りを埋める）
             Me.Controls.Add(lstMaster)
-            Me.Controls.Add(lblCond)
             Me.Controls.Add(pnlButton)
 
             Me.ResumeLayout(False)
@@ -125,7 +116,6 @@ Namespace frmMASTER_GET
                     Me.Text = "担当者検索"
             End Select
 
-            Call subCond_Disp()
             Call subMaster_Read()
 
             If lstMaster.Items.Count > 0 Then
@@ -133,25 +123,6 @@ Namespace frmMASTER_GET
                 lstMaster.Items(0).Focused = True
             End If
             lstMaster.Focus()
-
-        End Sub
-
-        ''' <summary>
-        ''' 範囲指定の内容を一覧の上に表示する。
-        ''' </summary>
-        Private Sub subCond_Disp()
-            Dim strCond As String = ""
-
-            If mblnInCond1_Flag = True Then
-                strCond = mstrInCond1_Name & "：" & mlngInCond1_From & " ～ " & mlngInCond1_To
-            End If
-            If mblnInCond2_Flag = True Then
-                If strCond <> "" Then strCond &= vbCrLf
-                strCond &= mstrInCond2_Name & "：" & mlngInCond2_From & " ～ " & mlngInCond2_To
-            End If
-
-            lblCond.Text = strCond
-            lblCond.Visible = (strCond <> "")
 
         End Sub
 
@@ -183,7 +154,7 @@ Namespace frmMASTER_GET
             lstMaster.Items.Clear()
 
             strTable = fncTable_Name()
-            If strTable = "" OrElse mcnnMate Is Nothing Then
+            If strTable = "" Then
                 Exit Sub
             End If
 
@@ -216,9 +187,7 @@ Namespace frmMASTER_GET
                 Loop
 
             Catch ex As Exception
-                If mobjCmn IsNot Nothing Then
-                    mobjCmn.psbログ出力ERR(gstrPGMID, strSQL, ex)
-                End If
+                mobjCmn.psbログ出力ERR(gstrPGMID, strSQL, ex)
                 MsgBox("マスタを読めませんでした。" & vbCrLf & ex.Message)
             Finally
                 If drdMate IsNot Nothing Then

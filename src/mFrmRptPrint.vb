@@ -151,24 +151,22 @@ Public Class mFrmRptPrint
         Dim ri As Integer
 
         mlstLine = New List(Of String())
-        If gudtURTZ IsNot Nothing Then
-            For ri = 1 To gudtURTZ.Length - 1
-                With gudtURTZ(ri)
-                    If .mintERR <> 0 Then
-                        mlstLine.Add(New String() {
-                            Format(ri, "#0"),
-                            Format(.mintSDATE, "#0"),
-                            Format(.mintTENPO, "#0"),
-                            Format(.mintREGNO, "#0"),
-                            Format(.mintDENP, "#0"),
-                            Format(.mintGYO, "#0"),
-                            Format(.mlngJAN, "#0"),
-                            If(.mintERR = 9, "未処理エラー", "処理エラー"),
-                            .mstrErr & ""})
-                    End If
-                End With
-            Next ri
-        End If
+        For ri = 1 To gudtURTZ.Length - 1
+            With gudtURTZ(ri)
+                If .mintERR <> 0 Then
+                    mlstLine.Add(New String() {
+                        Format(ri, "#0"),
+                        Format(.mintSDATE, "#0"),
+                        Format(.mintTENPO, "#0"),
+                        Format(.mintREGNO, "#0"),
+                        Format(.mintDENP, "#0"),
+                        Format(.mintGYO, "#0"),
+                        Format(.mlngJAN, "#0"),
+                        If(.mintERR = 9, "未処理エラー", "処理エラー"),
+                        .mstrErr & ""})
+                End If
+            End With
+        Next ri
 
         ' 明細が無くても見出しだけの1ページを出す
         mintPageMax = Math.Max(1, (mlstLine.Count + mintLINE_MAX - 1) \ mintLINE_MAX)
