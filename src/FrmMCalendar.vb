@@ -19,6 +19,7 @@ Namespace FrmMCalendar
 
             Me.SuspendLayout()
 
+            mclMCalender1.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
             mclMCalender1.Name = "mclMCalender1"
             mclMCalender1.MaxSelectionCount = 1
             mclMCalender1.Location = New Point(0, 0)

@@ -72,23 +72,28 @@ Public Class DialogTests
     <Fact>
     Public Sub J4_DoubleClickOnTheDateOpensTheCalendarAndTheChoiceIsWritten()
         Prepare()
-        Dim day15 = New Date(Now.Year, Now.Month, 15)
+        ' Not today: today's cell is drawn selected.
+        Dim day = New Date(Now.Year, Now.Month, If(Now.Day = 15, 14, 15))
+        Dim textPixels = 0
         OnDialog(Of mFrmMCalendar)(Sub(f)
                                        Dim cal = f.mclMCalender1
-                                       For y = 0 To cal.Height Step 4
-                                           For x = 0 To cal.Width Step 4
-                                               Dim hit = cal.HitTest(x, y)
-                                               If hit.HitArea = MonthCalendar.HitArea.Date AndAlso hit.Time.Date = day15 Then
-                                                   Click(cal, x, y)
-                                                   Exit Sub
-                                               End If
-                                           Next
-                                       Next
+                                       Dim cell = (From y In Enumerable.Range(0, cal.Height \ 2) From x In Enumerable.Range(0, cal.Width \ 2)
+                                                   Let hit = cal.HitTest(x * 2, y * 2)
+                                                   Where hit.HitArea = MonthCalendar.HitArea.Date AndAlso hit.Time.Date = day
+                                                   Select New Drawing.Point(x * 2, y * 2)).ToList()
+                                       Using shot As New Drawing.Bitmap(cal.Width, cal.Height)
+                                           cal.DrawToBitmap(shot, New Drawing.Rectangle(0, 0, cal.Width, cal.Height))
+                                           Dim box = Drawing.Rectangle.FromLTRB(cell.Min(Function(p) p.X), cell.Min(Function(p) p.Y), cell.Max(Function(p) p.X) + 1, cell.Max(Function(p) p.Y) + 1)
+                                           textPixels = (From y In Enumerable.Range(box.Top, box.Height) From x In Enumerable.Range(box.Left, box.Width)
+                                                         Where shot.GetPixel(x, y).GetBrightness() < 0.3F).Count()
+                                       End Using
+                                       Click(cal, cell(0).X, cell(0).Y)
                                    End Sub)
         Run(Sub(frm)
                 Click(frm.txtSDATE, count:=2)
-                Assert.Equal(Format(day15, "yyyy/MM/dd"), frm.txtSDATE.Text)
+                Assert.Equal(Format(day, "yyyy/MM/dd"), frm.txtSDATE.Text)
             End Sub)
+        Assert.True(textPixels > 0, "the day's number is drawn in its cell")
     End Sub
 
     <Fact>
