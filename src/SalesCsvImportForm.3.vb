@@ -223,13 +223,12 @@ Partial Public Class SalesCsvImportForm
 
             Case 4 '// F4:削除
 
-                ' These text boxes are assigned to numeric globals by implicit conversion, so a
-                ' blank or non-numeric field raises here. The date keeps only its digits once the
-                ' slashes are removed.
-                gintTenpoH = txtTENPO.Text
-                gintRegnoH = txtREGNO.Text
-                gintSdateH = Replace(txtSDATE.Text, "/", "")
-                gintMeisaiH = txtMeisai.Text
+                ' These text boxes are read into numeric globals with Val, so a blank field gives
+                ' 0. The date keeps only its digits once the slashes are removed.
+                gintTenpoH = Val(txtTENPO.Text)
+                gintRegnoH = Val(txtREGNO.Text)
+                gintSdateH = Val(Replace(txtSDATE.Text, "/", ""))
+                gintMeisaiH = Val(txtMeisai.Text)
 
                 Call SubDelate_Syori()
 
@@ -317,10 +316,10 @@ Partial Public Class SalesCsvImportForm
 
             Case 10 ' Ｆ10:読込処理
                 ' The same header fields are captured as in F4, before the read uses them.
-                gintTenpoH = txtTENPO.Text
-                gintRegnoH = txtREGNO.Text
-                gintSdateH = Replace(txtSDATE.Text, "/", "")
-                gintMeisaiH = txtMeisai.Text
+                gintTenpoH = Val(txtTENPO.Text)
+                gintRegnoH = Val(txtREGNO.Text)
+                gintSdateH = Val(Replace(txtSDATE.Text, "/", ""))
+                gintMeisaiH = Val(txtMeisai.Text)
 
                 ' Delete is turned off before reading so it cannot run while the file is loaded.
                 Fkey(4) = False '削除

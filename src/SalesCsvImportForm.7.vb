@@ -489,7 +489,8 @@ Partial Public Class SalesCsvImportForm
     '**********************************************************************
     Private Sub txtTENPO_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTENPO.Leave
 
-        Me.lblTenpoNM.Text = FncTenpo_NM_Get(CInt(Me.txtTENPO.Text))
+        ' Val gives 0 for an empty code, which has no name.
+        Me.lblTenpoNM.Text = FncTenpo_NM_Get(Val(Me.txtTENPO.Text))
 
     End Sub
 
