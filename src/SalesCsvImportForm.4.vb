@@ -326,8 +326,8 @@ FncCSV_Write_Item_Exit:
 
         intRi = 0
         ReDim gudtURTZ(0)
-        ' Each file line takes one slot from index 1 up, so gintRead_Max must be at least the
-        ' number of lines in the file. Index 0 stays unused. The first ReDim drops any rows left
+        ' Each line after the title lines takes one slot from index 1 up, so gintRead_Max must be
+        ' at least the number of those lines. Index 0 stays unused. The first ReDim drops any rows left
         ' from an earlier read.
         ReDim gudtURTZ(gintRead_Max)
 
@@ -338,50 +338,58 @@ FncCSV_Write_Item_Exit:
         CntFP.cntsubFP_Disp(6)
         Call CntFP.Refresh()
 
-        While Fs.Peek() <> -1
-            Reader = Fs.ReadLine
+        ' The reader is closed however the loop ends, so an error in a row leaves no handle open.
+        Try
+            While Fs.Peek() <> -1
+                Reader = Fs.ReadLine
 
-            '" を取る。
-            Reader = Replace(Reader, """", "")
+                '" を取る。
+                Reader = Replace(Reader, """", "")
 
-            ArrayReader = Split(Reader, ",")
-            SyoCnt = SyoCnt + 1
-            If SyoCnt < gintMeisaiH Then            'データの開始行より前なら･･
-                intRi = intRi + 1
-                gintOKNG_Co = gintOKNG_Co + 1
-                'エラー件数設定
-                gudtURTZ(intRi).mintERR = 999
-            Else
-                If FncSyohn_Numeric_Check(Reader) = True Then               '商品が数字かcheck
-                    intRi = intRi + 1
-                    ' The return value is not acted on, and the row keeps its slot either way.
-                    If FncCSV_Data_処理(Reader, intRi) = False Then
-                    End If
-                Else
+                ArrayReader = Split(Reader, ",")
+                SyoCnt = SyoCnt + 1
+                ' The title lines of the 種別 and ヘダー flags take no slot, as FncFile_Check leaves
+                ' them out of the count and the execute skips them.
+                If SyoCnt <= IIf(gint1LineFlag > 0, 1, 0) + IIf(gint2LineFlag > 0, 1, 0) Then
+                    Continue While
+                End If
+                If SyoCnt < gintMeisaiH Then            'データの開始行より前なら･･
                     intRi = intRi + 1
                     gintOKNG_Co = gintOKNG_Co + 1
                     'エラー件数設定
                     gudtURTZ(intRi).mintERR = 999
+                Else
+                    If FncSyohn_Numeric_Check(Reader) = True Then               '商品が数字かcheck
+                        intRi = intRi + 1
+                        ' The return value is not acted on, and the row keeps its slot either way.
+                        If FncCSV_Data_処理(Reader, intRi) = False Then
+                        End If
+                    Else
+                        intRi = intRi + 1
+                        gintOKNG_Co = gintOKNG_Co + 1
+                        'エラー件数設定
+                        gudtURTZ(intRi).mintERR = 999
+                    End If
                 End If
-            End If
-            ' The count labels are redrawn only every 100 rows rather than on each line. The final
-            ' values are written after the loop.
-            If (intRi Mod 100) = 0 Then
-                OkCountLabel.Text = Format(gintOK_Co, "#,##0")
-                lblOKNG_Co.Text = Format(gintOKNG_Co, "#,##0")
-                NgCountLabel.Text = Format(gintNG_Co, "#,##0")
-                OkCountLabel.Refresh()
-                lblOKNG_Co.Refresh()
-                NgCountLabel.Refresh()
-            End If
-            CntFP.mcntFPintPbar(1) = intRi
-            CntFP.cntsubFP_Disp(6)
-        End While
+                ' The count labels are redrawn only every 100 rows rather than on each line. The final
+                ' values are written after the loop.
+                If (intRi Mod 100) = 0 Then
+                    OkCountLabel.Text = Format(gintOK_Co, "#,##0")
+                    lblOKNG_Co.Text = Format(gintOKNG_Co, "#,##0")
+                    NgCountLabel.Text = Format(gintNG_Co, "#,##0")
+                    OkCountLabel.Refresh()
+                    lblOKNG_Co.Refresh()
+                    NgCountLabel.Refresh()
+                End If
+                CntFP.mcntFPintPbar(1) = intRi
+                CntFP.cntsubFP_Disp(6)
+            End While
+        Finally
+            Fs.Close()
+        End Try
         CntFP.mcntFPstrMsg = "ＣＳＶファイル読込後処理中です。"
         CntFP.cntsubFP_Disp(5)
         Call CntFP.Refresh()
-
-        Fs.Close()
 
         OkCountLabel.Text = Format(gintOK_Co, "#,##0")
         lblOKNG_Co.Text = Format(gintOKNG_Co, "#,##0")
@@ -401,8 +409,12 @@ FncCSV_Write_Item_Exit:
         strSyohn = ""
 
         ArrayReader = Split(strData, ",")         '商品をとる
-        ' intColam is 1-based, hence the -1. A line with fewer fields than that column raises an
-        ' exception that this function does not catch.
+        ' intColam is 1-based, hence the -1. A line with fewer fields than that column, such as a
+        ' blank line, has no product and fails the check.
+        If ArrayReader.Length < gudt項目Data(18).intColam Then
+            FncSyohn_Numeric_Check = False
+            Exit Function
+        End If
         strSyohn = ArrayReader(gudt項目Data(18).intColam - 1)
         If IsNumeric(strSyohn) = True Then
             ' Codes below 1000 are rejected as well as non-numeric ones, so "999" fails and "1000"

@@ -67,13 +67,32 @@ Public Class ImportTests
                  "A,12001,良,1080,1000,2",
                  "A,12002,数量なし,540,500,abc",
                  "A,12002,数量ゼロ,540,500,0",
-                 "A,12002,数量空,540,500,")
+                 "A,12002,数量空,540,500,",
+                 "",
+                 "A")
         Run(Sub(frm)
                 Keys("F10")
-                Assert.Equal("5/1/1/3", Counts(frm))
+                ' The blank and the one-field line have no product: unprocessed, not an abort.
+                Assert.Equal("7/1/3/3", Counts(frm))
+                Assert.Equal({999, 999}, {gudtURTZ(6).mintERR, gudtURTZ(7).mintERR})
                 Assert.Equal({",数量(N)", ",数量(Z)", ",数量(Nu)"}, {gudtURTZ(3).mstrErr, gudtURTZ(4).mstrErr, gudtURTZ(5).mstrErr})
                 Assert.Equal({1, 1, 1}, {gudtURTZ(3).mintERR, gudtURTZ(4).mintERR, gudtURTZ(5).mintERR})
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TitleLineFlaggedInTheDefinitionTakesNoSlotInReadOrExecute()
+        Prepare()
+        File.WriteAllText(DefinitionFile, File.ReadAllText(DefinitionFile, ShiftJis).Replace("売上データ,0000,", "売上データ,0001,"), ShiftJis)
+        WriteCsv(StandardCsv)
+        Run(Sub(frm)
+                Keys("F10")
+                Assert.Equal("4/2/0/2", Counts(frm))
+                OnMessage(DialogResult.OK)
+                Keys("F12")
+            End Sub)
+        Dim okLines = File.ReadAllLines(Directory.GetFiles(Path.Combine(Work, "ok")).Single(), Text.Encoding.Default)
+        Assert.Equal({"せんべい", "詰合せ"}, okLines.Select(Function(l) l.Split(","c)(6)))
     End Sub
 
     <Fact>
@@ -99,6 +118,8 @@ Public Class ImportTests
                 Keys("F12")
             End Sub)
         Run(Sub(frm)
+                ' A blank store code is read as 0, not a conversion error.
+                Keys("BackSpace", "Return")
                 OnMessage(DialogResult.No, messages)
                 Keys("F4")
                 Assert.Equal(0, Db.Rows("SELECT * FROM URTZM WHERE KAISYA = 9 AND DELDATE <> 0").Rows.Count)
