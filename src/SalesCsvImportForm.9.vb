@@ -280,7 +280,7 @@ Fnc実行後処理_End:
 		Frm.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
 		' The text is accepted only when, after its slashes are removed, it is numeric and forms a
 		' valid date as 0000/00/00. Otherwise the calendar opens on gintSTART_Date.
-		If IsNumeric(Replace(txtSDATE.Text, "/", "")) AndAlso IsDate(Format(CInt(Replace(txtSDATE.Text, "/", "")), "0000/00/00")) = True Then
+		If IsNumeric(Replace(txtSDATE.Text, "/", "")) AndAlso IsDate(Format(CLng(Replace(txtSDATE.Text, "/", "")), "0000/00/00")) = True Then
 			'フォーマッチが正常の場合(Nowを設定しない)
 			Frm.mclMCalender1.SelectionEnd = CDate(Format(Format(CInt(Replace(txtSDATE.Text, "/", "")), "0000/00/00")))
 		Else
