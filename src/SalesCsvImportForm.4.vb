@@ -327,8 +327,8 @@ FncCSV_Write_Item_Exit:
         intRi = 0
         ReDim gudtURTZ(0)
         ' Each line after the title lines takes one slot from index 1 up, so gintRead_Max must be
-        ' at least the number of those lines. Index 0 stays unused. The first ReDim drops any rows left
-        ' from an earlier read.
+        ' at least the number of those lines. Index 0 stays unused. The first ReDim drops any rows
+        ' left from an earlier read.
         ReDim gudtURTZ(gintRead_Max)
 
         ' The progress maximum is taken from the read-count label, whose text must convert with
