@@ -13,7 +13,13 @@ if [ ! -s "$PGDATA/PG_VERSION" ]; then
   mkdir -p "$PGDATA" && chown postgres "$PGDATA"
   as_pg "$PGBIN/initdb" -D "$PGDATA" -E UTF8 --locale=C -A trust >/dev/null
 fi
-if ! as_pg "$PGBIN/pg_ctl" -D "$PGDATA" status >/dev/null 2>&1; then
+if ! as_pg "$PGBIN/pg_isready" -q -h /tmp -p "$PGPORT"; then
+  # A server killed with an earlier session can stay a zombie, which pg_ctl and the server take
+  # for a running one: its pid file and socket lock are stale once it is gone or a zombie.
+  pid=$(head -1 "$PGDATA/postmaster.pid" 2>/dev/null || true)
+  if [ -n "$pid" ] && ! ps -o stat= -p "$pid" | grep -qv Z; then
+    rm -f "$PGDATA/postmaster.pid" "/tmp/.s.PGSQL.$PGPORT.lock"
+  fi
   as_pg "$PGBIN/pg_ctl" -D "$PGDATA" -l "$PGDATA/server.log" -w \
     -o "-p $PGPORT -k /tmp -c listen_addresses=localhost" start >/dev/null
 fi
