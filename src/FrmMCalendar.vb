@@ -3,26 +3,26 @@ Namespace FrmMCalendar
     ''' <summary>
     ''' 日付選択画面：日付のクリック（または Enter）でその日を mdtmOutDate に返して閉じる。
     ''' Esc では mblnOutFlag = False のまま閉じる。
-    ''' 呼び出し側が mclMCalender1 の FirstDayOfWeek と SelectionEnd、StartPosition、Location、Text を設定する。
+    ''' 呼び出し側が mclMCalendar1 の FirstDayOfWeek と SelectionEnd、StartPosition、Location、Text を設定する。
     ''' </summary>
     Public Class mFrmMCalendar
         Inherits System.Windows.Forms.Form
 
-        Public WithEvents mclMCalender1 As System.Windows.Forms.MonthCalendar
+        Public WithEvents mclMCalendar1 As System.Windows.Forms.MonthCalendar
 
         Public mblnOutFlag As Boolean '   選択有 = True
         Public mdtmOutDate As Date '   選択された日付
 
         Public Sub New()
 
-            mclMCalender1 = New System.Windows.Forms.MonthCalendar
+            mclMCalendar1 = New System.Windows.Forms.MonthCalendar
 
             Me.SuspendLayout()
 
-            mclMCalender1.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-            mclMCalender1.Name = "mclMCalender1"
-            mclMCalender1.MaxSelectionCount = 1
-            mclMCalender1.Location = New Point(0, 0)
+            mclMCalendar1.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+            mclMCalendar1.Name = "mclMCalendar1"
+            mclMCalendar1.MaxSelectionCount = 1
+            mclMCalendar1.Location = New Point(0, 0)
 
             Me.Name = "mFrmMCalendar"
             Me.Text = "年月日の選択"
@@ -30,8 +30,8 @@ Namespace FrmMCalendar
             Me.MaximizeBox = False
             Me.MinimizeBox = False
             Me.ShowInTaskbar = False
-            Me.Controls.Add(mclMCalender1)
-            Me.ClientSize = mclMCalender1.Size
+            Me.Controls.Add(mclMCalendar1)
+            Me.ClientSize = mclMCalendar1.Size
 
             Me.ResumeLayout(False)
 
@@ -43,9 +43,9 @@ Namespace FrmMCalendar
             If Me.Visible = True Then
                 mblnOutFlag = False
                 '選択日の月を表示する（SelectionEnd の設定だけでは表示月が変わらない環境がある）
-                mclMCalender1.SetDate(mclMCalender1.SelectionEnd)
-                Me.ClientSize = mclMCalender1.Size
-                mclMCalender1.Focus()
+                mclMCalendar1.SetDate(mclMCalendar1.SelectionEnd)
+                Me.ClientSize = mclMCalendar1.Size
+                mclMCalendar1.Focus()
             End If
         End Sub
 
@@ -59,7 +59,7 @@ Namespace FrmMCalendar
             Me.Close()
         End Sub
 
-        Private Sub mclMCalender1_DateSelected(sender As Object, e As DateRangeEventArgs) Handles mclMCalender1.DateSelected
+        Private Sub mclMCalendar1_DateSelected(sender As Object, e As DateRangeEventArgs) Handles mclMCalendar1.DateSelected
             Call subSelect(e.End)
         End Sub
 
@@ -69,7 +69,7 @@ Namespace FrmMCalendar
         Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
             Select Case keyData
                 Case Keys.Enter
-                    Call subSelect(mclMCalender1.SelectionEnd)
+                    Call subSelect(mclMCalendar1.SelectionEnd)
                     Return True
                 Case Keys.Escape
                     mblnOutFlag = False

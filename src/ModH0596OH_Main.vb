@@ -11,7 +11,7 @@ Public Module ModH0596OH_Main
         Public strDummy As String
         Public strName As String
         Public intFlag As Integer
-        Public intColam As Integer
+        Public intColumn As Integer
         Public intCheck As Integer
         Public intNumeric As Integer
         Public intZero As Integer
@@ -31,7 +31,7 @@ Public Module ModH0596OH_Main
 
     ''' <summary>起動条件（コマンドラインのカンマ区切り）</summary>
     Public Structure udtCommandData
-        Public mstrConnand As String
+        Public mstrCommand As String
     End Structure
 
     ''' <summary>CSV の一行分の売上データ</summary>

@@ -18,7 +18,7 @@ Partial Public Class SalesCsvImportForm
             End If
             '初期の拡張子指定
             .mstrCSV_Read_File_Name = "*.CSV"
-            .mstrCSV_Raed_Name = "*.CSV"
+            .mstrCSV_Read_Name = "*.CSV"
 
             '初期のファイル名設定
             .mstrCSV_Read_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "_" & gstrPGMID & ".csv"
@@ -409,13 +409,13 @@ FncCSV_Write_Item_Exit:
         strSyohn = ""
 
         ArrayReader = Split(strData, ",")         '商品をとる
-        ' intColam is 1-based, hence the -1. A line with fewer fields than that column, such as a
+        ' intColumn is 1-based, hence the -1. A line with fewer fields than that column, such as a
         ' blank line, has no product and fails the check.
-        If ArrayReader.Length < gudt項目Data(18).intColam Then
+        If ArrayReader.Length < gudt項目Data(18).intColumn Then
             FncSyohn_Numeric_Check = False
             Exit Function
         End If
-        strSyohn = ArrayReader(gudt項目Data(18).intColam - 1)
+        strSyohn = ArrayReader(gudt項目Data(18).intColumn - 1)
         If IsNumeric(strSyohn) = True Then
             ' Codes below 1000 are rejected as well as non-numeric ones, so "999" fails and "1000"
             ' passes.

@@ -18,7 +18,7 @@ Partial Public Class SalesCsvImportForm
 
 
         '項目の個数
-        gudt項目Data(0).intColam = 14
+        gudt項目Data(0).intColumn = 14
 
         ' Fields 1 and 2 are read below, so each heading line needs that many fields.
         strData = Split(mXml画面定義.Xml名称, ",")
@@ -284,7 +284,7 @@ Partial Public Class SalesCsvImportForm
         Call ParseCommandDefinition(strData)
         '条文データ取得　 -> 項目Data
 
-        If gudtCommandData(1).mstrConnand = "1" Then
+        If gudtCommandData(1).mstrCommand = "1" Then
             gblnAutoRun = True
         End If
 
@@ -303,7 +303,7 @@ Partial Public Class SalesCsvImportForm
             .strDummy = strData(0)
             .strName = Trim(strData(1))
             .intFlag = CInt(strData(2))
-            .intColam = CInt(strData(3))
+            .intColumn = CInt(strData(3))
 #If True Then   'UPD 2008/02/07 ----------------------------<<<
             .intCheck = CInt(strData(4))    'チェックデジット
 #End If         'UPD 2008/02/07 ----------------------------<<<
@@ -315,8 +315,8 @@ Partial Public Class SalesCsvImportForm
             ' Only active fields (flag above 0) count, so gintMaxColumn ends as the highest column
             ' any active field uses.
             If .intFlag > 0 Then
-                If .intColam > gintMaxColumn Then
-                    gintMaxColumn = .intColam
+                If .intColumn > gintMaxColumn Then
+                    gintMaxColumn = .intColumn
                 End If
             End If
         End With
@@ -327,20 +327,20 @@ Partial Public Class SalesCsvImportForm
         For I As Integer = 0 To strData.GetUpperBound(0)
             Select Case I
                 Case 0  '起動条件
-                    gudtCommandData(1).mstrConnand = strData(0)
+                    gudtCommandData(1).mstrCommand = strData(0)
 
                 Case 1  '処理年月日
-                    gudtCommandData(2).mstrConnand = strData(1)
+                    gudtCommandData(2).mstrCommand = strData(1)
 
 
                 Case 2  '起動時動作
-                    gudtCommandData(3).mstrConnand = strData(2)
+                    gudtCommandData(3).mstrCommand = strData(2)
 
                 Case 3  '呼出元
-                    gudtCommandData(4).mstrConnand = strData(3)
+                    gudtCommandData(4).mstrCommand = strData(3)
 
                 Case 4  '前回値呼出
-                    gudtCommandData(5).mstrConnand = strData(4)
+                    gudtCommandData(5).mstrCommand = strData(4)
 
             End Select
         Next I

@@ -150,7 +150,7 @@ Fnc実行後処理_End:
 		CntFP.Refresh()
     End Function
 	
-	Private Sub SubDelate_Syori()
+	Private Sub SubDelete_Syori()
 		Dim strMsg As String '  確認メッセージ用
 		Dim iRtn As DialogResult '  MessageBoxの戻り値を受ける
 		
@@ -162,7 +162,7 @@ Fnc実行後処理_End:
             mtrnOracle = mcnnMate.BeginTransaction  ' トランザクション開始
             ' URTZM is voided before URTZT inside one transaction. If the first update fails, the
             ' second is not run. The rollback has already happened inside FncSQL_Write_Exec_NO.
-            If FncDelate_Syori_Go() = True Then
+            If FncDelete_Syori_Go() = True Then
                 mtrnOracle.Commit()
                 MsgBox("削除されました。")
             Else
@@ -171,21 +171,21 @@ Fnc実行後処理_End:
         End If
 	End Sub
 	
-	Private Function FncDelate_Syori_Go() As Boolean
-		FncDelate_Syori_Go = True
-		If FncUrtam_Delate = True Then
+	Private Function FncDelete_Syori_Go() As Boolean
+		FncDelete_Syori_Go = True
+		If FncUrtzm_Delete = True Then
 		Else
-			FncDelate_Syori_Go = False
+			FncDelete_Syori_Go = False
 			Exit Function
 		End If
-		If FncUrtzt_Delate = True Then
+		If FncUrtzt_Delete = True Then
 		Else
-			FncDelate_Syori_Go = False
+			FncDelete_Syori_Go = False
 			Exit Function
 		End If
 	End Function
 	
-	Private Function FncUrtam_Delate() As Boolean
+	Private Function FncUrtzm_Delete() As Boolean
 		Dim strSQL As String
 		strSQL = ""
         strSQL = strSQL & " UPDATE URTZM  SET  "
@@ -199,10 +199,10 @@ Fnc実行後処理_End:
 		' This is a logical delete. Rows that are already voided keep their first DELDATE, and
 		' repeated runs change nothing.
 		strSQL = strSQL & "     AND DELDATE = 0 "
-		FncUrtam_Delate = FncSQL_Write_Exec_NO(strSQL)
+		FncUrtzm_Delete = FncSQL_Write_Exec_NO(strSQL)
 	End Function
 	
-	Private Function FncUrtzt_Delate() As Boolean
+	Private Function FncUrtzt_Delete() As Boolean
 		Dim strSQL As String
 		strSQL = ""
         strSQL = strSQL & " UPDATE URTZT SET "
@@ -214,7 +214,7 @@ Fnc実行後処理_End:
 		strSQL = strSQL & "     AND S_DATE  = " & gintSdateH
 		strSQL = strSQL & "     AND REGNO   = " & gintRegnoH
 		strSQL = strSQL & "     AND DELDATE = 0 "
-		FncUrtzt_Delate = FncSQL_Write_Exec_NO(strSQL)
+		FncUrtzt_Delete = FncSQL_Write_Exec_NO(strSQL)
 	End Function
 
     '=============================================================================
@@ -250,7 +250,7 @@ Fnc実行後処理_End:
 		subHome_Key_Down(153) 'カレンダー起動
 	End Sub
 	
-	Private Sub subCalender_Syori()
+	Private Sub subCalendar_Syori()
 		Dim Frm As FrmMCalendar.mFrmMCalendar
 		Frm = New FrmMCalendar.mFrmMCalendar
 		
@@ -258,19 +258,19 @@ Fnc実行後処理_End:
 		' own default.
 		Select Case gintIni週開始曜日
 			Case 1
-				Frm.mclMCalender1.FirstDayOfWeek = System.Windows.Forms.Day.Sunday
+				Frm.mclMCalendar1.FirstDayOfWeek = System.Windows.Forms.Day.Sunday
 			Case 2
-				Frm.mclMCalender1.FirstDayOfWeek = System.Windows.Forms.Day.Monday
+				Frm.mclMCalendar1.FirstDayOfWeek = System.Windows.Forms.Day.Monday
 			Case 3
-				Frm.mclMCalender1.FirstDayOfWeek = System.Windows.Forms.Day.Tuesday
+				Frm.mclMCalendar1.FirstDayOfWeek = System.Windows.Forms.Day.Tuesday
 			Case 4
-				Frm.mclMCalender1.FirstDayOfWeek = System.Windows.Forms.Day.Wednesday
+				Frm.mclMCalendar1.FirstDayOfWeek = System.Windows.Forms.Day.Wednesday
 			Case 5
-				Frm.mclMCalender1.FirstDayOfWeek = System.Windows.Forms.Day.Thursday
+				Frm.mclMCalendar1.FirstDayOfWeek = System.Windows.Forms.Day.Thursday
 			Case 6
-				Frm.mclMCalender1.FirstDayOfWeek = System.Windows.Forms.Day.Friday
+				Frm.mclMCalendar1.FirstDayOfWeek = System.Windows.Forms.Day.Friday
 			Case 7
-				Frm.mclMCalender1.FirstDayOfWeek = System.Windows.Forms.Day.Saturday
+				Frm.mclMCalendar1.FirstDayOfWeek = System.Windows.Forms.Day.Saturday
 		End Select
 		
 		Dim po As System.Drawing.Point
@@ -282,10 +282,10 @@ Fnc実行後処理_End:
 		' valid date as 0000/00/00. Otherwise the calendar opens on gintSTART_Date.
 		If IsNumeric(Replace(txtSDATE.Text, "/", "")) AndAlso IsDate(Format(CLng(Replace(txtSDATE.Text, "/", "")), "0000/00/00")) = True Then
 			'フォーマッチが正常の場合(Nowを設定しない)
-			Frm.mclMCalender1.SelectionEnd = CDate(Format(Format(CInt(Replace(txtSDATE.Text, "/", "")), "0000/00/00")))
+			Frm.mclMCalendar1.SelectionEnd = CDate(Format(Format(CInt(Replace(txtSDATE.Text, "/", "")), "0000/00/00")))
 		Else
 			'フォーマッチが正常でない場合(Nowを設定する)
-			Frm.mclMCalender1.SelectionEnd = CDate(Format(gintSTART_Date, "0000/00/00"))
+			Frm.mclMCalendar1.SelectionEnd = CDate(Format(gintSTART_Date, "0000/00/00"))
 		End If
 		Frm.Text = "年月日の選択"
 		ob = txtSDATE

@@ -105,7 +105,7 @@ Partial Public Class SalesCsvImportForm
         Call sub画面初期化()
 
         'フォルダクリア
-        Call SubOK_FIle_Delete()
+        Call SubOK_File_Delete()
 
         ' The flag is reset so the staff check below actually runs.
         mblnChk_Cancel = False
@@ -192,7 +192,7 @@ Partial Public Class SalesCsvImportForm
 
     End Sub
 
-    Private Sub subForcus実行(intTabIndex As Integer)
+    Private Sub subFocus実行(intTabIndex As Integer)
 
     End Sub
 
@@ -230,7 +230,7 @@ Partial Public Class SalesCsvImportForm
                 gintSdateH = Val(Replace(txtSDATE.Text, "/", ""))
                 gintMeisaiH = Val(txtMeisai.Text)
 
-                Call SubDelate_Syori()
+                Call SubDelete_Syori()
 
                 '//次の処理に行く
                 Call sub画面初期化()
@@ -502,17 +502,17 @@ Partial Public Class SalesCsvImportForm
 
 
     ''' <summary>
-    ''' intTag indexes gudt項目Data, and its intColam selects the action: 0 does nothing, 999 opens
+    ''' intTag indexes gudt項目Data, and its intColumn selects the action: 0 does nothing, 999 opens
     ''' the calendar and any other value is passed as the master number to the search form.
     ''' </summary>
     Private Sub subHome_Key_Down(intTag As Integer)
 
-        Dim intMaspaNo As Integer
+        Dim intMasterNo As Integer
         Dim objCmn As frmMASTER_GET.mfrmMASTER_GET
 
-        intMaspaNo = gudt項目Data(intTag).intColam
+        intMasterNo = gudt項目Data(intTag).intColumn
 
-        Select Case intMaspaNo
+        Select Case intMasterNo
 
             Case 0
                 '# Homeｷｰが押下されたコントロール(Tag)が配列インデックスになっているため、
@@ -520,7 +520,7 @@ Partial Public Class SalesCsvImportForm
 
             Case 999 '伝票日付 電卓サブルーチン
 
-                Call subCalender_Syori()
+                Call subCalendar_Syori()
 
                 txtMeisai.Focus()
                 txtMeisai.SelectAll()
@@ -544,7 +544,7 @@ Partial Public Class SalesCsvImportForm
                     .mlngInCond2_From = 0 '#　○コード範囲開始
                     .mlngInCond2_To = 0 '#　○コード範囲終了
 
-                    .mintInMaster = intMaspaNo
+                    .mintInMaster = intMasterNo
                     .mintInKaisya = gintIni会社
                     ' The flag is raised before the dialog so the staff check is skipped while it
                     ' is open.

@@ -148,7 +148,7 @@ Partial Public Class SalesCsvImportForm
 #Region "FncCSV_Data_処理"
     Private Function FncCSV_Data_処理(ByVal strData As String, ByVal intLine As Integer) As Boolean
 
-        Dim strDate() As String
+        Dim strField() As String
         Dim i As Integer
         Dim intXml As Integer
 
@@ -156,13 +156,13 @@ Partial Public Class SalesCsvImportForm
 
         ' Split ignores quotes. Quote characters are removed from each field afterwards at 183,
         ' for example "0123" in quotes becomes 0123.
-        strDate = Split(strData, ",")
+        strField = Split(strData, ",")
 
         ' A row with fewer than gintMaxColumn fields is not column-checked. Fields beyond
         ' gintMaxColumn are ignored.
-        If strDate.Length < gintMaxColumn Then
-            FncFncCSV_Data_Set(intLine, 92, "9")
-            FncFncCSV_Data_Set(intLine, 91, "全体長(" & CStr(strDate.Length) & ")")
+        If strField.Length < gintMaxColumn Then
+            FncCSV_Data_Set(intLine, 92, "9")
+            FncCSV_Data_Set(intLine, 91, "全体長(" & CStr(strField.Length) & ")")
             FncCSV_Data_処理 = False
         Else
             '明細クリア
@@ -185,9 +185,9 @@ Partial Public Class SalesCsvImportForm
                 ' Definitions are numbered 2 to 150. Only those with Flag 1 and a 1-based column
                 ' number equal to i + 1 are checked against this field.
                 For intXml = 2 To 150
-                    If gudt項目Data(intXml).intFlag = 1 AndAlso (gudt項目Data(intXml).intColam = (i + 1)) Then
+                    If gudt項目Data(intXml).intFlag = 1 AndAlso (gudt項目Data(intXml).intColumn = (i + 1)) Then
                         '項目チェック＆MOVE
-                        If FncCSV_Data_Check_Main(intLine, intXml, Replace(strDate(i), """", "")) = False Then
+                        If FncCSV_Data_Check_Main(intLine, intXml, Replace(strField(i), """", "")) = False Then
                             FncCSV_Data_処理 = False
                             Exit For
                         End If
@@ -206,7 +206,7 @@ Partial Public Class SalesCsvImportForm
         If gudtURTZ(intLine).mintERR = 0 Then
             ' Slip and print sequence numbers are drawn only for rows without errors, so rejected
             ' rows use up no numbers.
-            gobjCommDB.pfcGetUriitzSEQ_999()
+            gobjCommDB.pfcGetUritzSEQ_999()
             gudtURTZ(intLine).mintDENP = gobjCommDB.mintUritzSEQ_999
             gobjCommDB.pfcGetUritzSEQ_888()
             gudtURTZ(intLine).mintPRSEQ = gobjCommDB.mintUritzSEQ_888
@@ -253,26 +253,26 @@ Partial Public Class SalesCsvImportForm
                     strData = "0"
                 End If
             Else
-                FncFncCSV_Data_Set(intLine, 90, "1")
-                FncFncCSV_Data_Set(intLine, 91, strMsg & "(Nu)")
+                FncCSV_Data_Set(intLine, 90, "1")
+                FncCSV_Data_Set(intLine, 91, strMsg & "(Nu)")
             End If
         ElseIf FncNumeric_check(strData, intNumeric) Then 'NUMERIC CHECK
             ' The checks run in the order numeric, zero, byte. The first one that fails adds its
             ' suffix (N), (Z) or (B) to the message.
             If FncZero_check(strData, intZero, intNumeric) Then 'ZERO CHECK
                 If FncByte_check(strData, intByte, intNumeric) Then 'BYTE CHECK
-                    FncFncCSV_Data_Set(intLine, intXml, strData)
+                    FncCSV_Data_Set(intLine, intXml, strData)
                 Else
-                    FncFncCSV_Data_Set(intLine, 90, "1")
-                    FncFncCSV_Data_Set(intLine, 91, strMsg & "(B)")
+                    FncCSV_Data_Set(intLine, 90, "1")
+                    FncCSV_Data_Set(intLine, 91, strMsg & "(B)")
                 End If
             Else
-                FncFncCSV_Data_Set(intLine, 90, "1")
-                FncFncCSV_Data_Set(intLine, 91, strMsg & "(Z)")
+                FncCSV_Data_Set(intLine, 90, "1")
+                FncCSV_Data_Set(intLine, 91, strMsg & "(Z)")
             End If
         Else
-            FncFncCSV_Data_Set(intLine, 90, "1")
-            FncFncCSV_Data_Set(intLine, 91, strMsg & "(N)")
+            FncCSV_Data_Set(intLine, 90, "1")
+            FncCSV_Data_Set(intLine, 91, strMsg & "(N)")
         End If
 
     End Function
@@ -342,11 +342,11 @@ Partial Public Class SalesCsvImportForm
         End If
     End Function
 
-    Private Function FncFncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
+    Private Function FncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
         Dim strName As String
         Dim intCheck As Integer
 
-        FncFncCSV_Data_Set = True
+        FncCSV_Data_Set = True
         strName = ""
         intCheck = 0
 

@@ -93,7 +93,7 @@ Partial Public Class SalesCsvImportForm
     ''' Deletes the OK files (folder of entry 202, name of entry 202 & "_yyyyMMdd.csv") dated more
     ''' than entry 202's Flag days before today. A Flag of 0 keeps them all.
     ''' </summary>
-    Private Sub SubOK_FIle_Delete()
+    Private Sub SubOK_File_Delete()
         Dim strLimit As String = Format(Now.AddDays(-gudt項目Data(202).intFlag), "yyyyMMdd")
         Dim strDate As String
 

@@ -8,7 +8,7 @@ Partial Class SalesCsvImportForm
     Private Sub InitializeComponent()
         Me.CntFP = New cntFkeyPanel.cntFkeyPanel()
         Me.lblMemo1 = New System.Windows.Forms.Label()
-        Me.CntHP = New cntHaedPanel.cntHeadPanel()
+        Me.CntHP = New cntHeadPanel.cntHeadPanel()
         Me.lbl処理区分 = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Label3 = New System.Windows.Forms.Label()

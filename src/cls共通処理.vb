@@ -32,7 +32,7 @@ Public Class cls共通処理
     Public mintSYSDATE_Time As Integer              ' HHmmss
     Public mstrMsg_1 As String
 
-    Public mstrCSV_Read_Title, mstrCSV_Read_Path, mstrCSV_Read_File_Name, mstrCSV_Raed_Name As String
+    Public mstrCSV_Read_Title, mstrCSV_Read_Path, mstrCSV_Read_File_Name, mstrCSV_Read_Name As String
     Public mintCSV_Read_Status As Integer           ' 0:選択 1:対象なし 2:エラー 3:戻る
     Public mstrCSV_Write_Title, mstrCSV_Write_Path, mstrCSV_Write_Name As String
     Public mstrCSV_Write_Filter, mstrCSV_Write_Filter_Chk, mstrCSV_Write_File_Name As String
@@ -83,7 +83,7 @@ Public Class cls共通処理
         mintSYSDATE_Time = CInt(strNow.Substring(8, 6))
     End Sub
 
-    Public Sub pfcGetUriitzSEQ_999()
+    Public Sub pfcGetUritzSEQ_999()
         mintUritzSEQ_999 = CInt(FncSQL_Scalar("SELECT NEXTVAL('URITZ_SEQ_999')"))
     End Sub
 
@@ -126,20 +126,20 @@ Public Class cls共通処理
 #End Region
 
 #Region "CSV"
-    ''' <summary>読込ファイルの選択。mstrCSV_Read_Path の mstrCSV_Raed_Name に合うファイルから選ぶ。</summary>
+    ''' <summary>読込ファイルの選択。mstrCSV_Read_Path の mstrCSV_Read_Name に合うファイルから選ぶ。</summary>
     Public Sub pfcCSV_READ_Main()
         If Not Directory.Exists(mstrCSV_Read_Path) Then
             mintCSV_Read_Status = 2
             Exit Sub
         End If
-        If Not Directory.GetFiles(mstrCSV_Read_Path).Any(Function(f) LCase(Path.GetFileName(f)) Like LCase(mstrCSV_Raed_Name)) Then
+        If Not Directory.GetFiles(mstrCSV_Read_Path).Any(Function(f) LCase(Path.GetFileName(f)) Like LCase(mstrCSV_Read_Name)) Then
             mintCSV_Read_Status = 1
             Exit Sub
         End If
         Using dlg As New OpenFileDialog
             dlg.Title = mstrCSV_Read_Title
             dlg.InitialDirectory = mstrCSV_Read_Path
-            dlg.Filter = mstrCSV_Raed_Name & "|" & mstrCSV_Raed_Name & ";" & LCase(mstrCSV_Raed_Name)
+            dlg.Filter = mstrCSV_Read_Name & "|" & mstrCSV_Read_Name & ";" & LCase(mstrCSV_Read_Name)
             If dlg.ShowDialog() = DialogResult.OK Then
                 mstrCSV_Read_File_Name = dlg.FileName
                 mintCSV_Read_Status = 0

@@ -1,4 +1,4 @@
-Namespace cntHaedPanel
+Namespace cntHeadPanel
 
     '-------------------------------------------------------------------
     '  ヘッダーパネル

@@ -43,6 +43,6 @@ CREATE TABLE URTZT (
 CREATE TABLE URPRM (LIKE URTZM);
 CREATE TABLE URPRT (LIKE URTZT);
 
--- Slip numbers (pfcGetUriitzSEQ_999) and print sequence numbers (pfcGetUritzSEQ_888).
+-- Slip numbers (pfcGetUritzSEQ_999) and print sequence numbers (pfcGetUritzSEQ_888).
 CREATE SEQUENCE URITZ_SEQ_999 MAXVALUE 99999999 CYCLE;
 CREATE SEQUENCE URITZ_SEQ_888 MAXVALUE 99999999 CYCLE;

@@ -79,7 +79,7 @@ Public Class DialogTests
         Dim day = New Date(Now.Year, Now.Month, If(Now.Day = 15, 14, 15))
         Dim textPixels = 0
         OnDialog(Of mFrmMCalendar)(Sub(f)
-                                       Dim cal = f.mclMCalender1
+                                       Dim cal = f.mclMCalendar1
                                        Dim cell = (From y In Enumerable.Range(0, cal.Height \ 2) From x In Enumerable.Range(0, cal.Width \ 2)
                                                    Let hit = cal.HitTest(x * 2, y * 2)
                                                    Where hit.HitArea = MonthCalendar.HitArea.Date AndAlso hit.Time.Date = day
