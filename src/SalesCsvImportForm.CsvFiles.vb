@@ -49,7 +49,6 @@ Partial Public Class SalesCsvImportForm
     End Function
 
     Private Sub subＣＳＶ書出処理()
-        Dim strFileName As String
         Dim intStatus As Integer
 
         If gobjCommDB.FncGET_MSG(26, 26) Then
@@ -74,7 +73,6 @@ Partial Public Class SalesCsvImportForm
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
 
         gobjCommDB.pfcCSV_Write_Main()
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
 
         If intStatus = 0 Then       'OK
@@ -307,7 +305,6 @@ FncCSV_Write_Item_Exit:
     Private Function FncCSV読込処理_GO() As Boolean
         Dim Fs As System.IO.StreamReader
         Dim Reader As String
-        Dim ArrayReader() As String
         Dim SyoCnt As Integer
         Dim intRi As Integer
 
@@ -346,7 +343,6 @@ FncCSV_Write_Item_Exit:
                 '" を取る。
                 Reader = Replace(Reader, """", "")
 
-                ArrayReader = Split(Reader, ",")
                 SyoCnt = SyoCnt + 1
                 ' The title lines of the 種別 and ヘダー flags take no slot, as FncFile_Check leaves
                 ' them out of the count and the execute skips them.

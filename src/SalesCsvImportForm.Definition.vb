@@ -618,7 +618,6 @@ Partial Public Class SalesCsvImportForm
     Private Function FncTenpo_Check(ByVal intCD As Integer) As Boolean
         Dim Adr(0) As Object
         Dim Wrow As DataRow
-        Dim strSQL, strWHERE As String
 
         FncTenpo_Check = True
         Adr(0) = Nothing
@@ -644,7 +643,6 @@ Partial Public Class SalesCsvImportForm
     Private Function FncTenpo_NM_Get(ByVal intCD As Integer) As String
         Dim Adr(0) As Object
         Dim Wrow As DataRow
-        Dim strSQL, strWHERE As String
 
         FncTenpo_NM_Get = ""
         Adr(0) = Nothing
@@ -673,7 +671,6 @@ Partial Public Class SalesCsvImportForm
     Private Function FncBumon_Check(ByVal intCD As Integer) As Boolean
         Dim Adr(0) As Object
         Dim Wrow As DataRow
-        Dim strSQL, strWHERE As String
 
         FncBumon_Check = True
         Adr(0) = Nothing
@@ -699,7 +696,6 @@ Partial Public Class SalesCsvImportForm
     Private Function FncMaker_Check(ByVal intCD As Integer) As Boolean
         Dim Adr(0) As Object
         Dim Wrow As DataRow
-        Dim strSQL, strWHERE As String
 
         FncMaker_Check = True
         Adr(0) = Nothing

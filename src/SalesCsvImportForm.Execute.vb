@@ -225,7 +225,6 @@ Fnc実行後処理_End:
     ' 機能説明  :mcmdMateコマンドでcnnMateコネクションに対し、SQLを実行する（更新系）
     '=============================================================================
     Public Function FncSQL_Write_Exec_NO(ByVal strSQL As String) As Boolean
-        Dim lngReco As Integer
         Try
             mcmdMate.Transaction = mtrnOracle
             With mcmdMate
@@ -233,7 +232,7 @@ Fnc実行後処理_End:
                 .Connection = mcnnMate
                 .CommandText = strSQL
             End With
-            lngReco = mcmdMate.ExecuteNonQuery
+            mcmdMate.ExecuteNonQuery()
             FncSQL_Write_Exec_NO = True
 
         Catch ex As Exception
@@ -309,9 +308,7 @@ Fnc実行後処理_End:
 	End Function
 	
 	Private Function Fnc実行処理_Main() As Boolean
-		Dim intI As Integer
 		Fnc実行処理_Main = True
-		intI = CInt(lblRead_Co.Text)
 		gintWrite_Co = 0
 		gintTouroku_Co = 0
 		lblSyori_Co.Text = Format(gintWrite_Co, "#,##0")

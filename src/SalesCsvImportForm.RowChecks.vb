@@ -42,7 +42,6 @@ Partial Public Class SalesCsvImportForm
                 Fs_READ.Close()
 
                 Dim objRead1 As StreamReader
-                Dim strDataX As String
                 Dim intRead_Co As Integer
 
                 '読込ファイル open
@@ -56,7 +55,7 @@ Partial Public Class SalesCsvImportForm
 
                     intRead_Co = intRead_Co + 1
 
-                    strDataX = objRead1.ReadLine()
+                    objRead1.ReadLine()
 
                 Loop
                 '１行タイトルの場合
@@ -162,7 +161,7 @@ Partial Public Class SalesCsvImportForm
         ' gintMaxColumn are ignored.
         If strField.Length < gintMaxColumn Then
             FncCSV_Data_Set(intLine, 92, "9")
-            FncCSV_Data_Set(intLine, 91, "全体長(" & CStr(strField.Length) & ")")
+            FncCSV_Data_Set(intLine, 91, "全体長(" & strField.Length & ")")
             FncCSV_Data_処理 = False
         Else
             '明細クリア
@@ -344,17 +343,14 @@ Partial Public Class SalesCsvImportForm
 
     Private Function FncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
         Dim strName As String
-        Dim intCheck As Integer
 
         FncCSV_Data_Set = True
         strName = ""
-        intCheck = 0
 
-        ' Indexes 90 and above are message slots with no column definition, so no name or check
-        ' flag is read for them.
+        ' Indexes 90 and above are message slots with no column definition, so no name is
+        ' read for them.
         If intXml < 90 Then
             strName = Trim(gudt項目Data(intXml).strName)
-            intCheck = gudt項目Data(intXml).intCheck
         End If
 
         With gudtURTZ(intLine)

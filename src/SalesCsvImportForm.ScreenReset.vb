@@ -120,8 +120,7 @@ Partial Public Class SalesCsvImportForm
         ' ＣＳＶ書込み画面表示
         gobjCommDB.pfcCSV_Write_Main()
 
-        ' Read only after the save dialog returns, because it sets both values.
-        Dim strFileName As String = gobjCommDB.mstrCSV_Write_File_Name
+        ' Read only after the save dialog returns, because it sets the status.
         Dim intStatus As Integer = gobjCommDB.mintCSV_Write_Status
 
         ' 書込み状況表示
