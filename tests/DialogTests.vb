@@ -1,7 +1,7 @@
 Imports CsvImportScreen.frmMASTER_GET
 Imports CsvImportScreen.FrmMCalendar
 
-''' <summary>J2 staff, J3 store, J4 calendar, J5 F11, J13 F9, J14 Shift+F9, J15 Shift+F5.</summary>
+''' <summary>Staff, store, calendar, F11, F9, Shift+F9 and Shift+F5.</summary>
 Public Class DialogTests
 
     Private Shared Sub Choose(code As String)
@@ -20,7 +20,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub J2_UnknownStaffOpensSearchAndAStaffWithPasswordMustGiveIt()
+    Public Sub UnknownStaffOpensSearchAndAStaffWithPasswordMustGiveIt()
         Prepare(staff:="00077")
         Dim messages As New List(Of String)
         Dim masters As New List(Of Integer)
@@ -44,7 +44,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub J3_StoreCodeShowsItsNameAndHomeOpensTheStoreSearch()
+    Public Sub StoreCodeShowsItsNameAndHomeOpensTheStoreSearch()
         Prepare()
         Run(Sub(frm)
                 Keys("BackSpace", "2", "Return")
@@ -63,7 +63,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub J3_StoreComboFillsCodeAndName()
+    Public Sub StoreComboFillsCodeAndName()
         Prepare()
         Run(Sub(frm)
                 Click(frm.CboTENPO, 8, 10)
@@ -73,7 +73,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub J4_DoubleClickOnTheDateOpensTheCalendarAndTheChoiceIsWritten()
+    Public Sub DoubleClickOnTheDateOpensTheCalendarAndTheChoiceIsWritten()
         Prepare()
         ' Not today: today's cell is drawn selected.
         Dim day = New Date(Now.Year, Now.Month, If(Now.Day = 15, 14, 15))
@@ -100,7 +100,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub J5_F11ChoosesTheFileThatF10Reads()
+    Public Sub F11ChoosesTheFileThatF10Reads()
         Prepare()
         Dim chosen = Path.Combine(Work, "out", "other.csv")
         File.WriteAllLines(chosen, StandardCsv.Take(2), Text.Encoding.Default)
@@ -114,7 +114,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub J13_F9ShowsTheDefinitionReadOnly()
+    Public Sub F9ShowsTheDefinitionReadOnly()
         Prepare()
         Run(Sub(frm)
                 OnDialog(Of FrmH0596OH_変更)(Sub(f)
@@ -129,7 +129,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub J14_ShiftF9SavesAChangedDefinitionThatTheNextStartReads()
+    Public Sub ShiftF9SavesAChangedDefinitionThatTheNextStartReads()
         Prepare()
         Run(Sub(frm)
                 frm.txtMeisai.Text = "9"
@@ -150,7 +150,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub J15_ShiftF5SavesSettingsUsedAtTheNextStart()
+    Public Sub ShiftF5SavesSettingsUsedAtTheNextStart()
         Prepare()
         Dim folder = Path.Combine(Work, "in")
         Run(Sub(frm)

@@ -1,4 +1,4 @@
-''' <summary>J6 F10 read, J7 F12 execute, J8 F4 delete, and the checks of the read.</summary>
+''' <summary>F10 read, F12 execute, F4 delete, and the checks of the read.</summary>
 Public Class ImportTests
 
     Private Shared Function Counts(frm As SalesCsvImportForm) As String
@@ -6,7 +6,7 @@ Public Class ImportTests
     End Function
 
     <Fact>
-    Public Sub J6_F10ReadsRowsAgainstTheMastersAndSwitchesKeys()
+    Public Sub F10ReadsRowsAgainstTheMastersAndSwitchesKeys()
         Prepare()
         WriteCsv(StandardCsv)
         Run(Sub(frm)
@@ -20,7 +20,7 @@ Public Class ImportTests
     End Sub
 
     <Fact>
-    Public Sub J7_F12PostsGoodRowsAndSetComponentsWritesOkNgFilesAndDeletesInput()
+    Public Sub F12PostsGoodRowsAndSetComponentsWritesOkNgFilesAndDeletesInput()
         Prepare()
         WriteCsv(StandardCsv)
         Dim messages As New List(Of String)
@@ -108,7 +108,7 @@ Public Class ImportTests
     End Sub
 
     <Fact>
-    Public Sub J8_F4DeletesTheStoreDateRegisterRowsOnlyAfterYes()
+    Public Sub F4DeletesTheStoreDateRegisterRowsOnlyAfterYes()
         Prepare()
         WriteCsv(StandardCsv)
         Dim messages As New List(Of String)

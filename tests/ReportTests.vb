@@ -1,4 +1,4 @@
-''' <summary>J9 F5, J10 F6, J11 F7, J12 F8: the error rows on screen, printer, PDF and CSV.</summary>
+''' <summary>F5, F6, F7, F8: the error rows on screen, printer, PDF and CSV.</summary>
 Public Class ReportTests
 
     Private Shared Sub ReadStandardCsv()
@@ -7,7 +7,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J9_F5ShowsTheErrorListOnScreen()
+    Public Sub F5ShowsTheErrorListOnScreen()
         ReadStandardCsv()
         Dim pages As Integer
         Run(Sub(frm)
@@ -28,7 +28,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J10_F6PrintsTheErrorListOnThePrinter()
+    Public Sub F6PrintsTheErrorListOnThePrinter()
         ReadStandardCsv()
         Dim spool = "/root/PDF"
         Dim before = If(Directory.Exists(spool), Directory.GetFiles(spool).Length, 0)
@@ -50,7 +50,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J11_F7WritesTheErrorListAsPdfWhereTheDialogSays()
+    Public Sub F7WritesTheErrorListAsPdfWhereTheDialogSays()
         ReadStandardCsv()
         Dim target = Path.Combine(Work, "out", "errors.pdf")
         Run(Sub(frm)
@@ -64,7 +64,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J12_F8WritesTheErrorRowsAsCsvAndCancelSaysSo()
+    Public Sub F8WritesTheErrorRowsAsCsvAndCancelSaysSo()
         ReadStandardCsv()
         Dim target = Path.Combine(Work, "out", "errors.csv")
         Run(Sub(frm)

@@ -1,8 +1,8 @@
-''' <summary>J1 start, J16 F3, J17 F1, J18 unattended run.</summary>
+''' <summary>Start, F3, F1, the unattended run and the key panel.</summary>
 Public Class StartTests
 
     <Fact>
-    Public Sub J1_StartShowsHeaderAndKeysAndClearsOldOkFiles()
+    Public Sub StartShowsHeaderAndKeysAndClearsOldOkFiles()
         Prepare()
         Dim okDir = Path.Combine(Work, "ok")
         Dim oldFile = Path.Combine(okDir, "OK_売上File_" & Format(Now.AddDays(-40), "yyyyMMdd") & ".csv")
@@ -25,7 +25,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J16_F3PutsTheScreenBackToItsStartState()
+    Public Sub F3PutsTheScreenBackToItsStartState()
         Prepare()
         Run(Sub(frm)
                 Keys("BackSpace", "3", "Return", "BackSpace", "5", "Return")
@@ -38,7 +38,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J17_F1WritesStaffAndLastPathBackAndClosesTheConnection()
+    Public Sub F1WritesStaffAndLastPathBackAndClosesTheConnection()
         Prepare(staff:="1")
         WriteCsv(StandardCsv)
         Dim connection As Oracle.DataAccess.Client.OracleConnection = Nothing
@@ -69,7 +69,7 @@ Public Class StartTests
     End Function
 
     <Fact>
-    Public Sub J18_UnattendedRunPostsUnderTheScreensStoreRegisterAndDateAndCloses()
+    Public Sub UnattendedRunPostsUnderTheScreensStoreRegisterAndDateAndCloses()
         Prepare()
         WriteCsv(StandardCsv)
         Assert.Equal(0, RunUnattended())
@@ -81,7 +81,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J18_UnattendedRunWithoutInputLogsTheFailedReadAndCloses()
+    Public Sub UnattendedRunWithoutInputLogsTheFailedReadAndCloses()
         Prepare()
         Assert.Equal(0, RunUnattended())
         Assert.Matches("処理対象はありませんでした。[\s\S]*読込処理失敗しました。[\s\S]*自動実行終了しました。", LogText)
@@ -89,7 +89,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J19_KeyPanelFollowsShiftTakesClicksAndIgnoresDisabledKeys()
+    Public Sub KeyPanelFollowsShiftTakesClicksAndIgnoresDisabledKeys()
         Prepare()
         WriteCsv(StandardCsv)
         Run(Sub(frm)
