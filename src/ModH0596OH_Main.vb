@@ -93,7 +93,7 @@ Public Module ModH0596OH_Main
 #End Region
 
 #Region "初期設定の写し"
-    Public gintIni会社, gintIni店舗, gintIni端末, gintInt複数起動 As Integer
+    Public gintIni会社, gintIni店舗, gintIni端末, gintIni複数起動 As Integer
     Public gstrIni名称, gstrIni端末名称, gstrIniオラクル As String
     Public glngIni担当者 As Long
     Public gstrIniCSV_READ_PATH, gstrIniCSV_READ_PATHLast As String

@@ -115,7 +115,7 @@ Partial Public Class SalesCsvImportForm
         ModH0596OH_Main.gintIni端末 = CInt(ModH0596OH_Main.gobjCommDB.Xml初期設定.Xml端末)
         ModH0596OH_Main.gstrIni端末名称 = ModH0596OH_Main.gobjCommDB.Xml初期設定.Xml端末名称
         ModH0596OH_Main.glngIni担当者 = CLng(ModH0596OH_Main.gobjCommDB.Xml初期設定.Xml担当者)
-        ModH0596OH_Main.gintInt複数起動 = CInt(ModH0596OH_Main.gobjCommDB.Xml初期設定.Xml複数起動)
+        ModH0596OH_Main.gintIni複数起動 = CInt(ModH0596OH_Main.gobjCommDB.Xml初期設定.Xml複数起動)
         ModH0596OH_Main.gstrIniオラクル = ModH0596OH_Main.gobjCommDB.Xml初期設定.Xmlオラクル
         ModH0596OH_Main.gstrIniCSV_READ_PATH = ModH0596OH_Main.gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
         ModH0596OH_Main.gstrIniCSV_READ_PATHLast = ModH0596OH_Main.gobjCommDB.Xml初期設定.XmlCSV_READ_PATHLast
