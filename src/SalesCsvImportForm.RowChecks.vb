@@ -153,7 +153,7 @@ Partial Public Class SalesCsvImportForm
 
         FncCSV_Data_処理 = True
 
-        ' Split ignores quotes. Quote characters are removed from each field afterwards at 183,
+        ' Split ignores quotes. Quote characters are removed from each field before it is checked,
         ' for example "0123" in quotes becomes 0123.
         strField = Split(strData, ",")
 
