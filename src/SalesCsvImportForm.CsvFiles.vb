@@ -304,7 +304,7 @@ FncCSV_Write_Item_Exit:
     End Function
     Private Function FncCSV読込処理_GO() As Boolean
         Dim Fs As System.IO.StreamReader
-        Dim Reader As String
+        Dim strLine As String
         Dim SyoCnt As Integer
         Dim intRi As Integer
 
@@ -338,10 +338,10 @@ FncCSV_Write_Item_Exit:
         ' The reader is closed however the loop ends, so an error in a row leaves no handle open.
         Try
             While Fs.Peek() <> -1
-                Reader = Fs.ReadLine
+                strLine = Fs.ReadLine
 
                 '" を取る。
-                Reader = Replace(Reader, """", "")
+                strLine = Replace(strLine, """", "")
 
                 SyoCnt = SyoCnt + 1
                 ' The title lines of the 種別 and ヘダー flags take no slot, as FncFile_Check leaves
@@ -355,10 +355,10 @@ FncCSV_Write_Item_Exit:
                     'エラー件数設定
                     gudtURTZ(intRi).mintERR = 999
                 Else
-                    If FncSyohn_Numeric_Check(Reader) = True Then               '商品が数字かcheck
+                    If FncSyohn_Numeric_Check(strLine) = True Then               '商品が数字かcheck
                         intRi = intRi + 1
                         ' The return value is not acted on, and the row keeps its slot either way.
-                        If FncCSV_Data_処理(Reader, intRi) = False Then
+                        If FncCSV_Data_処理(strLine, intRi) = False Then
                         End If
                     Else
                         intRi = intRi + 1
@@ -495,9 +495,6 @@ FncCSV_Write_Item_Exit:
 
     End Sub
     Private Function FncEOSCD_SYOHN_Get() As Boolean
-        Dim Syohn As Boolean
-        Dim EOSCD As Boolean
-        Dim SETMF As Boolean
 
         FncEOSCD_SYOHN_Get = True
 
@@ -506,12 +503,9 @@ FncCSV_Write_Item_Exit:
 
         ' Each master is fetched only if the one before it loaded, in the order EOSCD, SYOHN,
         ' SETMF. The first failure stops the chain.
-        EOSCD = FncEOSCD_GET()
-        If EOSCD = True Then
-            Syohn = FncSYOHN_GET()
-            If Syohn = True Then
-                SETMF = FncSETMF_GET()
-                If SETMF = True Then
+        If FncEOSCD_GET() = True Then
+            If FncSYOHN_GET() = True Then
+                If FncSETMF_GET() = True Then
 
                 Else
                     FncEOSCD_SYOHN_Get = False
